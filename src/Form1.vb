@@ -612,7 +612,7 @@ Public Class Form1
                 Case "ax*(n)"
                     ADc = ax(Xdim + 1)
                     For i = Xdim To 1 Step -1
-                        ADc += ax(i) * ADr ^ i
+                        ADc += ax(i) * ADr ^ (Xdim - i + 1)
                     Next
                 Case "aLog(x)"
                     If ADr > 0 Then

@@ -94,6 +94,16 @@ Public Class FormTests
     End Sub
 
     <Fact>
+    Public Sub PolynomialCurveFitPairsEachCoefficientWithItsPower()
+        Using ui As New Ui(Nothing, "OK")
+            ui.Ctl("TextBoxCurve").Text = "y=-0.3x4+1.08x3-0.2x2+1.9x+0.21"
+            ui.Answer("Open|" & ui.Csv("two.csv", "0.01", 2), "OK")
+            ui.Click("ButtonRePlay")
+            Assert.Equal(7.05, CDbl(ui.Field("ADc")), 3)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub DataFileWithAnUnderscoreIsNumberedAndCloseClearsIt()
         Using ui As New Ui(Nothing, "OK")
             Dim F = Path.Combine(ui.Dir, "run_.csv")
