@@ -1355,6 +1355,7 @@ ErrorExit:
                     AD(ADi) = ADr
                     If ADi = 0 Then Start_F = 1
                     DrawData("p")
+                    Result(ADi) = CStr(ADc)
                     ADi += 1
                 End While
                 SerialPort.Close()

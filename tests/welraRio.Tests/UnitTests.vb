@@ -207,6 +207,7 @@ Public Class UnitTests
             Assert.Equal("Sampling Time(Sec),1", File.ReadAllLines(F)(2))
             Assert.Equal(2, Rows(F).Length)
             Assert.All(Rows(F), Sub(r) Assert.InRange(CDbl(r(0)), 0.59, 0.61))
+            Assert.All(Rows(F), Sub(r) Assert.Equal(r(0), r(2)))
         End Using
     End Sub
 
