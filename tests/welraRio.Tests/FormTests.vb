@@ -22,14 +22,13 @@ Public Class FormTests
         Using ui As New Ui(Nothing, "OK")
             Dir = ui.Dir
             SetFile = Path.Combine(Dir, "set.csv")
-            DataFile = Path.Combine(Dir, "run.csv")
             ui.Ctl("ComboBoxPort").Text = "/dev/ttyUSB8"
             ui.Field("ZeroR0") = "510"
             ui.Field("ZeroR1") = "512"
             ui.Field("ZeroR2") = "513"
             ui.Field("Vref") = "900"
-            ui.Answer("OK", "Open|" & DataFile, "Open|" & SetFile)
-            ui.Click("NormalToolStripMenuItem")
+            DataFile = ui.DataFile("run.csv")
+            ui.Answer("Open|" & SetFile)
             ui.Click("SaveAsToolStripMenuItem")
             ui.Ctl("TextBoxFscale").Text = "3"
             ui.Close("Yes")
@@ -106,10 +105,7 @@ Public Class FormTests
     <Fact>
     Public Sub DataFileWithAnUnderscoreIsNumberedAndCloseClearsIt()
         Using ui As New Ui(Nothing, "OK")
-            Dim F = Path.Combine(ui.Dir, "run_.csv")
-            ui.Answer("OK", "Open|" & F)
-            ui.Click("NormalToolStripMenuItem")
-            Assert.Equal(F, ui.Ctl("TextBoxData").Text)
+            Assert.Equal(ui.DataFile("run_.csv"), ui.Ctl("TextBoxData").Text)
             Assert.Equal("0", ui.Field("DataNo"))
             ui.Click("OfflineToolStripMenuItem")
             Assert.Equal("", ui.Ctl("TextBoxData").Text)

@@ -93,6 +93,13 @@ Public Class Ui
         End If
     End Sub
 
+    ''' <summary>Chooses the data file Name in Dir with Data File > Open.</summary>
+    Public Function DataFile(Name As String) As String
+        DataFile = Path.Combine(Dir, Name)
+        Answer("OK", "Open|" & DataFile)
+        Click("NormalToolStripMenuItem")
+    End Function
+
     ''' <summary>A private field of Form1.</summary>
     Public Property Field(Name As String) As Object
         Get

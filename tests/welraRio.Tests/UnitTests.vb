@@ -63,6 +63,14 @@ Public Class UnitTests
         Assert.True(ui.Pump(5, Function() ui.Field("ADi") > 2))
     End Sub
 
+    ''' <summary>Presses Mark N times, with points in between.</summary>
+    Private Shared Sub Mark(ui As Ui, N As Integer)
+        For i = 1 To N
+            ui.Click("ButtonMark")
+            ui.Pump(0.3)
+        Next
+    End Sub
+
     ''' <summary>The last point of the run, in volts.</summary>
     Private Shared Function Last(ui As Ui) As Double
         Return CDbl(ui.Field("AD")(ui.Field("ADi") - 1))
@@ -92,9 +100,7 @@ Public Class UnitTests
     <Fact>
     Public Sub RunFollowsTheInputAndStopsByItselfSavingANumberedCsv()
         Using ui = Calibrated()
-            Dim F = Path.Combine(ui.Dir, "run_.csv")
-            ui.Answer("OK", "Open|" & F)
-            ui.Click("NormalToolStripMenuItem")
+            ui.DataFile("run_.csv")
             ' 0.2 Sec/div and Mean 2: a point of two readings every 10 pixels, a page a second.
             ui.Ctl("TextTime").Text = "0.2"
             ui.Ctl("TextBoxMean").Text = "2"
@@ -119,9 +125,7 @@ Public Class UnitTests
     <Fact>
     Public Sub StopEndsTheRunAndSavesTheCsv()
         Using ui = Calibrated()
-            Dim F = Path.Combine(ui.Dir, "run.csv")
-            ui.Answer("OK", "Open|" & F)
-            ui.Click("NormalToolStripMenuItem")
+            Dim F = ui.DataFile("run.csv")
             Start(ui, 0.6)
             ui.Click("ButtonStop")
             Assert.Equal(New Object() {0, "Start"}, New Object() {ui.Field("Measure"), ui.Ctl("ButtonStart").Text})
@@ -133,14 +137,9 @@ Public Class UnitTests
     <Fact>
     Public Sub MarksAreNumberedInTheCsvAndSetTheScaleInMarkMode()
         Using ui = Calibrated()
-            Dim F = Path.Combine(ui.Dir, "run.csv")
-            ui.Answer("OK", "Open|" & F)
-            ui.Click("NormalToolStripMenuItem")
+            Dim F = ui.DataFile("run.csv")
             Start(ui, 0.6)
-            For Each m In {1, 2}
-                ui.Click("ButtonMark")
-                ui.Pump(0.3)
-            Next
+            Mark(ui, 2)
             ui.Click("ButtonStop")
             Assert.Equal({"1", "2"}, Rows(F).Select(Function(r) r(1)).Where(Function(m) m <> ""))
 
@@ -149,10 +148,7 @@ Public Class UnitTests
             ui.Ctl("TextTime").Text = "5"
             Unit.Volts = 0.6
             ui.Click("ButtonStart")
-            For Each m In {1, 2, 3}
-                ui.Click("ButtonMark")
-                ui.Pump(0.3)
-            Next
+            Mark(ui, 3)
             ui.Click("ButtonStop")
             Assert.Equal({"1", "2", "3"}, Rows(F).Select(Function(r) r(1)))
             Assert.Equal(80.0F, ui.Field("Tpoint"))
