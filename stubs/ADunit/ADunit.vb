@@ -54,7 +54,8 @@ Module ADunit
                 Range = CInt(Mid(Cmd, 2))
             Case "QQ"
                 ' The 10-bit count: its high 8 bits, then its low 2 bits as the top of a byte.
-                Dim C As Integer = Reading(Range)
+                Dim R As Integer = Range
+                Dim C As Integer = Reading(R)
                 Send((C \ 4).ToString("X2") & ((C Mod 4) * 64).ToString("X2") & vbLf)
             Case "ST"
                 StreamOn = True
