@@ -1111,7 +1111,7 @@ ErrorExit:
     End Sub
 
     ''' <summary>
-    ''' Converts the click to plot coordinates using the picture box position (295, 130), then
+    ''' Converts the click to plot coordinates using the picture box's own position, then
     ''' inverts the vertical mapping. Example: row 150 with 100 / 200 gives 0.5.
     ''' </summary>
     Private Sub PictureBoxD_Click(sender As System.Object, e As System.EventArgs) Handles PictureBoxD.Click
@@ -1122,9 +1122,9 @@ ErrorExit:
         Dim Xpoint As Integer
 
         Xpoint = p.X
-        Xpoint -= 295
+        Xpoint -= PictureBoxD.Left
         Ypoint = p.Y
-        Ypoint -= 130
+        Ypoint -= PictureBoxD.Top
         Y = (400 - Yzero - Ypoint) / Yposition
         Dim S1 As String = " " & Y
         Dim fnt1 As New Font("MS UI Gothic", 10)
@@ -1146,9 +1146,9 @@ ErrorExit:
         Dim Xpoint As Integer
 
         Xpoint = p.X
-        Xpoint -= 94
+        Xpoint -= PictureBoxZ.Left
         Ypoint = p.Y
-        Ypoint -= 130
+        Ypoint -= PictureBoxZ.Top
         Y = (400 - Yzero - Ypoint) / Yposition
         Dim S1 As String = " " & Y
         Dim fnt1 As New Font("MS UI Gothic", 10)

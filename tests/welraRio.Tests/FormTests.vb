@@ -155,12 +155,12 @@ Public Class FormTests
     <Fact>
     Public Sub ClickOnThePlotOrTheHistoryPaneWritesTheValueThere()
         Using ui As New Ui(Nothing, "OK")
-            For Each Pane In {("PictureBoxD", 295), ("PictureBoxZ", 94)}
-                ' Form1 takes the click from the cursor, less the pane's place (x, 130) in the form:
+            For Each Pane In {"PictureBoxD", "PictureBoxZ"}
+                ' A click where the pane stands on the screen, however the form is scaled:
                 ' row 150 of the scale 2 / -2 is 0.5, written at the click beside a black tick.
-                Cursor.Position = ui.Form.PointToScreen(New Point(Pane.Item2 + 100, 130 + 150))
-                Dim Box As PictureBox = ui.Ctl(Pane.Item1)
-                GetType(welraRio.Form1).GetMethod(Pane.Item1 & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ui.Form, {Box, EventArgs.Empty})
+                Dim Box As PictureBox = ui.Ctl(Pane)
+                Cursor.Position = Box.PointToScreen(New Point(100, 150))
+                GetType(welraRio.Form1).GetMethod(Pane & "_Click", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ui.Form, {Box, EventArgs.Empty})
                 ' The same drawn by the test 100 rows lower must look the same.
                 Using g = Box.CreateGraphics()
                     g.DrawString(" 0.5", New Font("MS UI Gothic", 10), Brushes.Green, 100, 250)
