@@ -1463,6 +1463,7 @@ ErrorExit:
 
     Private Sub CloseDataFile_Click(sender As System.Object, e As System.EventArgs) Handles OfflineToolStripMenuItem.Click
         TextBoxData.Text = ""
+        DataDir = ""
     End Sub
 
     Private Sub SetFile()

@@ -131,6 +131,14 @@ Public Class UnitTests
             Assert.Equal(New Object() {0, "Start"}, New Object() {ui.Field("Measure"), ui.Ctl("ButtonStart").Text})
             Assert.NotEmpty(Rows(F))
             Assert.All(Rows(F), Sub(r) Assert.InRange(CDbl(r(0)), 0.59, 0.61))
+
+            ' After Data File > Close a run saves nothing.
+            Dim Saved = File.ReadAllText(F)
+            ui.Click("OfflineToolStripMenuItem")
+            Start(ui, 0.3)
+            ui.Click("ButtonStop")
+            Assert.Equal(Saved, File.ReadAllText(F))
+            Assert.Equal({F}, Directory.GetFiles(ui.Dir, "*.csv"))
         End Using
     End Sub
 
