@@ -177,7 +177,7 @@ Public Class Form1
                     Command("JS")
                     Command("KI")
                     ' The offline sampling interval goes to the unit in 10 ms ticks.
-                    TMCMD = CInt(TextBoxSampling.Text) * 100
+                    TMCMD = CInt(CSng(TextBoxSampling.Text) * 100)
                     TM = Convert.ToString(TMCMD, 16)
                     Send8Ch(TM)
                     Command("KS")
@@ -404,7 +404,6 @@ Public Class Form1
             Case "2"
                 AD = (AD - CInt(ZeroR2)) * 100
         End Select
-        AD = AD - SoftZero
 
         Return AD
     End Function
@@ -596,6 +595,7 @@ Public Class Form1
             Timer1.Enabled = Me.Enabled
 
         End If
+        g.Dispose()
 
     End Sub
 
@@ -697,7 +697,7 @@ Public Class Form1
                 If Page = 0 Then GoTo ExitEND
             End If
 
-            Dim bmpBAK As New Bitmap(PictureBoxD.Width, PictureBoxD.Height)
+            Dim bmpBAK As Bitmap
             bmpBAK = PictureBoxD.Image
             Dim gBAK As Graphics = Graphics.FromImage(PictureBoxZ.Image)
             ' PictureBoxZ receives the plot from x = 301 onward, so the last divisions of the page
@@ -1055,11 +1055,10 @@ ErrorExit:
                 ZeroR0 = GetVin("R0")
                 ZeroR1 = GetVin("R1")
                 ZeroR2 = GetVin("R2")
+                ' Shown relative to 512 counts, the midpoint of the 10-bit span.
+                TextBoxComment.Text = "Zero=" & CInt(ZeroR0) - 512
             End If
             SerialPort.Close()
-
-            ' Shown relative to 512 counts, the midpoint of the 10-bit span.
-            TextBoxComment.Text = "Zero=" & CInt(ZeroR0) - 512
 
         End If
 
@@ -1269,7 +1268,7 @@ ErrorExit:
                     Dim Str1 As String
                     Dim sp As Integer
                     Dim Mn As Integer
-                    Dim srfile As New System.IO.StreamReader(fname, System.Text.Encoding.Default)
+                    Using srfile As New System.IO.StreamReader(fname, System.Text.Encoding.Default)
                     Str1 = srfile.ReadLine
                     Str1 = srfile.ReadLine
                     Str1 = srfile.ReadLine
@@ -1296,7 +1295,7 @@ ErrorExit:
                         End If
                         Mn -= 1
                     End While
-                    srfile.Close()
+                    End Using
                 Catch ex As Exception
 
                     ToolTip1.Show(ex.Message, Me, 100, 44, 300000)
@@ -1378,7 +1377,7 @@ ErrorExit:
                         Exit Sub
                     End If
 
-                    SaveData_main(fname, CSng(TextTime.Text) / 20, ADi)
+                    SaveData_main(fname, Nt, ADi)
                 End If
 
 

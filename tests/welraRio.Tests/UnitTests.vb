@@ -91,6 +91,17 @@ Public Class UnitTests
 
     <Fact>
     Public Sub ZeroAndReferenceCalibrate()
+        ' Closed before any calibration, the next start reads an empty zero; Cancel keeps it.
+        Dim Dir As String
+        Using ui As New Ui(Nothing, "OK")
+            Dir = ui.Dir
+            ui.Close("No")
+        End Using
+        Using ui As New Ui(Dir, "OK", "Cancel")
+            ui.Ctl("ComboBoxPort").Text = Unit.Port
+            ui.Click("ZeroToolStripMenuItem")
+            Assert.Equal("", ui.Field("ZeroR0"))
+        End Using
         Using ui = Calibrated()
             Assert.Equal({"512", "512", "512", "900"}, {"ZeroR0", "ZeroR1", "ZeroR2", "Vref"}.Select(Function(n) CStr(ui.Field(n))))
             Assert.Equal("Vref=388", ui.Ctl("TextBoxComment").Text)
@@ -199,19 +210,28 @@ Public Class UnitTests
     Public Sub OfflineLoggingIsDownloadedPlottedAndSaved()
         Using ui = Calibrated()
             ui.Ctl("RadioButtonOffline").Checked = True
-            ui.Ctl("TextBoxSampling").Text = "1"
+            ui.Ctl("TextBoxSampling").Text = "0.5"
             Unit.Volts = 0.6
             ui.Answer("OK")
             ui.Click("ButtonStart")
-            Threading.Thread.Sleep(2500)
+            Threading.Thread.Sleep(1200)
             Dim F = Path.Combine(ui.Dir, "offline.csv")
             ui.Answer("OK", "Yes", "Open|" & F)
             ui.Click("ButtonRePlay")
-            Assert.Equal({"100", "20", "Sec/div"}, {ui.Ctl("TextBoxMean").Text, ui.Ctl("TextTime").Text, ui.Ctl("ComboBoxTime").Text})
-            Assert.Equal("Sampling Time(Sec),1", File.ReadAllLines(F)(2))
+            Assert.Equal({"50", "10.0", "Sec/div"}, {ui.Ctl("TextBoxMean").Text, ui.Ctl("TextTime").Text, ui.Ctl("ComboBoxTime").Text})
+            Assert.Equal("Sampling Time(Sec),0.5", File.ReadAllLines(F)(2))
             Assert.Equal(2, Rows(F).Length)
             Assert.All(Rows(F), Sub(r) Assert.InRange(CDbl(r(0)), 0.59, 0.61))
             Assert.All(Rows(F), Sub(r) Assert.Equal(r(0), r(2)))
+
+            ' A minute or more a sample: TextTime is in Min/div, the file still in seconds.
+            ui.Ctl("TextBoxSampling").Text = "90"
+            ui.Answer("OK")
+            ui.Click("ButtonStart")
+            ui.Answer("OK", "Yes", "Open|" & F)
+            ui.Click("ButtonRePlay")
+            Assert.Equal({"30", "Min/div"}, {ui.Ctl("TextTime").Text, ui.Ctl("ComboBoxTime").Text})
+            Assert.Equal("Sampling Time(Sec),90", File.ReadAllLines(F)(2))
         End Using
     End Sub
 
