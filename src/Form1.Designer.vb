@@ -33,17 +33,17 @@ Partial Class Form1
         Me.MenuStrip1 = New System.Windows.Forms.MenuStrip()
         Me.SetToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.SettingFileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.NewToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.OpenToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.OpenSetFileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.SaveSetFileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.SaveAsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.PortToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CalibrationToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.ZeroToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.Reference185VToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.PortToolStripMenuItem1 = New System.Windows.Forms.ToolStripMenuItem()
         Me.Curve_Fit = New System.Windows.Forms.ToolStripMenuItem()
-        Me.ADunitSetToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.NormalToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
-        Me.OfflineToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.DataFileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.OpenDataFileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
+        Me.CloseDataFileToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.HelpToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.VersionToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
         Me.OnLineManualToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem()
@@ -136,7 +136,7 @@ Partial Class Form1
         '
         'MenuStrip1
         '
-        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SetToolStripMenuItem1, Me.Curve_Fit, Me.ADunitSetToolStripMenuItem, Me.HelpToolStripMenuItem})
+        Me.MenuStrip1.Items.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SetToolStripMenuItem1, Me.Curve_Fit, Me.DataFileToolStripMenuItem, Me.HelpToolStripMenuItem})
         Me.MenuStrip1.Location = New System.Drawing.Point(0, 0)
         Me.MenuStrip1.Name = "MenuStrip1"
         Me.MenuStrip1.Padding = New System.Windows.Forms.Padding(7, 2, 0, 2)
@@ -146,29 +146,29 @@ Partial Class Form1
         '
         'SetToolStripMenuItem1
         '
-        Me.SetToolStripMenuItem1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SettingFileToolStripMenuItem, Me.PortToolStripMenuItem, Me.PortToolStripMenuItem1})
+        Me.SetToolStripMenuItem1.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.SettingFileToolStripMenuItem, Me.CalibrationToolStripMenuItem, Me.PortToolStripMenuItem1})
         Me.SetToolStripMenuItem1.Name = "SetToolStripMenuItem1"
         Me.SetToolStripMenuItem1.Size = New System.Drawing.Size(40, 22)
         Me.SetToolStripMenuItem1.Text = "Set"
         '
         'SettingFileToolStripMenuItem
         '
-        Me.SettingFileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewToolStripMenuItem, Me.OpenToolStripMenuItem, Me.SaveAsToolStripMenuItem})
+        Me.SettingFileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.OpenSetFileToolStripMenuItem, Me.SaveSetFileToolStripMenuItem, Me.SaveAsToolStripMenuItem})
         Me.SettingFileToolStripMenuItem.Name = "SettingFileToolStripMenuItem"
         Me.SettingFileToolStripMenuItem.Size = New System.Drawing.Size(142, 22)
         Me.SettingFileToolStripMenuItem.Text = "Setting File"
         '
-        'NewToolStripMenuItem
+        'OpenSetFileToolStripMenuItem
         '
-        Me.NewToolStripMenuItem.Name = "NewToolStripMenuItem"
-        Me.NewToolStripMenuItem.Size = New System.Drawing.Size(123, 22)
-        Me.NewToolStripMenuItem.Text = "Open"
+        Me.OpenSetFileToolStripMenuItem.Name = "OpenSetFileToolStripMenuItem"
+        Me.OpenSetFileToolStripMenuItem.Size = New System.Drawing.Size(123, 22)
+        Me.OpenSetFileToolStripMenuItem.Text = "Open"
         '
-        'OpenToolStripMenuItem
+        'SaveSetFileToolStripMenuItem
         '
-        Me.OpenToolStripMenuItem.Name = "OpenToolStripMenuItem"
-        Me.OpenToolStripMenuItem.Size = New System.Drawing.Size(123, 22)
-        Me.OpenToolStripMenuItem.Text = "Save"
+        Me.SaveSetFileToolStripMenuItem.Name = "SaveSetFileToolStripMenuItem"
+        Me.SaveSetFileToolStripMenuItem.Size = New System.Drawing.Size(123, 22)
+        Me.SaveSetFileToolStripMenuItem.Text = "Save"
         '
         'SaveAsToolStripMenuItem
         '
@@ -176,12 +176,12 @@ Partial Class Form1
         Me.SaveAsToolStripMenuItem.Size = New System.Drawing.Size(123, 22)
         Me.SaveAsToolStripMenuItem.Text = "Save As"
         '
-        'PortToolStripMenuItem
+        'CalibrationToolStripMenuItem
         '
-        Me.PortToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZeroToolStripMenuItem, Me.Reference185VToolStripMenuItem})
-        Me.PortToolStripMenuItem.Name = "PortToolStripMenuItem"
-        Me.PortToolStripMenuItem.Size = New System.Drawing.Size(142, 22)
-        Me.PortToolStripMenuItem.Text = "Calibration"
+        Me.CalibrationToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.ZeroToolStripMenuItem, Me.Reference185VToolStripMenuItem})
+        Me.CalibrationToolStripMenuItem.Name = "CalibrationToolStripMenuItem"
+        Me.CalibrationToolStripMenuItem.Size = New System.Drawing.Size(142, 22)
+        Me.CalibrationToolStripMenuItem.Text = "Calibration"
         '
         'ZeroToolStripMenuItem
         '
@@ -207,24 +207,24 @@ Partial Class Form1
         Me.Curve_Fit.Size = New System.Drawing.Size(73, 22)
         Me.Curve_Fit.Text = "Curve Fit"
         '
-        'ADunitSetToolStripMenuItem
+        'DataFileToolStripMenuItem
         '
-        Me.ADunitSetToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NormalToolStripMenuItem, Me.OfflineToolStripMenuItem})
-        Me.ADunitSetToolStripMenuItem.Name = "ADunitSetToolStripMenuItem"
-        Me.ADunitSetToolStripMenuItem.Size = New System.Drawing.Size(72, 22)
-        Me.ADunitSetToolStripMenuItem.Text = "Data File"
+        Me.DataFileToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.OpenDataFileToolStripMenuItem, Me.CloseDataFileToolStripMenuItem})
+        Me.DataFileToolStripMenuItem.Name = "DataFileToolStripMenuItem"
+        Me.DataFileToolStripMenuItem.Size = New System.Drawing.Size(72, 22)
+        Me.DataFileToolStripMenuItem.Text = "Data File"
         '
-        'NormalToolStripMenuItem
+        'OpenDataFileToolStripMenuItem
         '
-        Me.NormalToolStripMenuItem.Name = "NormalToolStripMenuItem"
-        Me.NormalToolStripMenuItem.Size = New System.Drawing.Size(107, 22)
-        Me.NormalToolStripMenuItem.Text = "Open"
+        Me.OpenDataFileToolStripMenuItem.Name = "OpenDataFileToolStripMenuItem"
+        Me.OpenDataFileToolStripMenuItem.Size = New System.Drawing.Size(107, 22)
+        Me.OpenDataFileToolStripMenuItem.Text = "Open"
         '
-        'OfflineToolStripMenuItem
+        'CloseDataFileToolStripMenuItem
         '
-        Me.OfflineToolStripMenuItem.Name = "OfflineToolStripMenuItem"
-        Me.OfflineToolStripMenuItem.Size = New System.Drawing.Size(107, 22)
-        Me.OfflineToolStripMenuItem.Text = "Close"
+        Me.CloseDataFileToolStripMenuItem.Name = "CloseDataFileToolStripMenuItem"
+        Me.CloseDataFileToolStripMenuItem.Size = New System.Drawing.Size(107, 22)
+        Me.CloseDataFileToolStripMenuItem.Text = "Close"
         '
         'HelpToolStripMenuItem
         '
@@ -822,7 +822,7 @@ Partial Class Form1
     Friend WithEvents SetToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SettingFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Curve_Fit As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents ADunitSetToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DataFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents HelpToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PictureBoxD As System.Windows.Forms.PictureBox
     Friend WithEvents Label1 As System.Windows.Forms.Label
@@ -842,14 +842,14 @@ Partial Class Form1
     Friend WithEvents ButtonRePlay As System.Windows.Forms.Button
     Friend WithEvents Label8 As System.Windows.Forms.Label
     Friend WithEvents Label9 As System.Windows.Forms.Label
-    Friend WithEvents PortToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CalibrationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents PortToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents ComboBoxPort As System.Windows.Forms.ComboBox
     Friend WithEvents ZeroToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Reference185VToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Label10 As System.Windows.Forms.Label
-    Friend WithEvents NormalToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents OfflineToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenDataFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents CloseDataFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Label11 As System.Windows.Forms.Label
     Friend WithEvents ButtonMark As System.Windows.Forms.Button
     Friend WithEvents TextBoxMean As System.Windows.Forms.TextBox
@@ -877,8 +877,8 @@ Partial Class Form1
     Friend WithEvents TextBoxSet As System.Windows.Forms.TextBox
     Friend WithEvents TextBoxData As System.Windows.Forms.TextBox
     Friend WithEvents TextBoxMark As System.Windows.Forms.TextBox
-    Friend WithEvents NewToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
-    Friend WithEvents OpenToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OpenSetFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SaveSetFileToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SaveAsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents Label19 As System.Windows.Forms.Label
     Friend WithEvents TextBoxAutoStop As System.Windows.Forms.TextBox

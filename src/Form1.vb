@@ -1412,7 +1412,7 @@ ErrorExit:
     Private Sub TextBoxmV_TextChanged(sender As System.Object, e As System.EventArgs) Handles TextBoxmV.TextChanged
     End Sub
 
-    Private Sub OpenDataFile_Click(sender As System.Object, e As System.EventArgs) Handles NormalToolStripMenuItem.Click
+    Private Sub OpenDataFile_Click(sender As System.Object, e As System.EventArgs) Handles OpenDataFileToolStripMenuItem.Click
         Dim ofdSampleDialog As OpenFileDialog
         Dim st2 As String
         Dim sp As Integer
@@ -1460,7 +1460,7 @@ ErrorExit:
 
     End Sub
 
-    Private Sub CloseDataFile_Click(sender As System.Object, e As System.EventArgs) Handles OfflineToolStripMenuItem.Click
+    Private Sub CloseDataFile_Click(sender As System.Object, e As System.EventArgs) Handles CloseDataFileToolStripMenuItem.Click
         TextBoxData.Text = ""
         DataDir = ""
     End Sub
@@ -1552,12 +1552,12 @@ ErrorExit:
         End If
     End Sub
 
-    Private Sub OpenSetFile_Click(sender As System.Object, e As System.EventArgs) Handles NewToolStripMenuItem.Click
+    Private Sub OpenSetFile_Click(sender As System.Object, e As System.EventArgs) Handles OpenSetFileToolStripMenuItem.Click
         SetFile()
         LoadPara()
     End Sub
 
-    Private Sub SaveSetFile_Click(sender As System.Object, e As System.EventArgs) Handles OpenToolStripMenuItem.Click
+    Private Sub SaveSetFile_Click(sender As System.Object, e As System.EventArgs) Handles SaveSetFileToolStripMenuItem.Click
         SavePara()
 
     End Sub

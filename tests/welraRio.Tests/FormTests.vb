@@ -57,17 +57,17 @@ Public Class FormTests
             ui.Ctl("TextBoxCurve").Text = "y=x"
             ui.Ctl("TextBoxAutoStop").Text = ""
             ui.Answer("Open|" & F)
-            ui.Click("NewToolStripMenuItem")
+            ui.Click("OpenSetFileToolStripMenuItem")
             Assert.Equal("y=2.1x-0.76", ui.Ctl("TextBoxCurve").Text)
             Assert.Equal("3", ui.Ctl("TextBoxAutoStop").Text)
             Assert.Equal(F, ui.Ctl("TextBoxSet").Text)
 
             ui.Ctl("TextBoxUnit").Text = "mV"
-            ui.Click("OpenToolStripMenuItem")
+            ui.Click("SaveSetFileToolStripMenuItem")
             Assert.Equal("mV", File.ReadAllLines(F)(1))
 
             ui.Answer("Open|" & Path.Combine(ui.Dir, "none.csv"))
-            ui.Click("NewToolStripMenuItem")
+            ui.Click("OpenSetFileToolStripMenuItem")
             Assert.Equal("設定ファイル" & Path.Combine(ui.Dir, "none.csv") & "がありません。", ui.Seen.Last())
         End Using
     End Sub
@@ -107,7 +107,7 @@ Public Class FormTests
         Using ui As New Ui(Nothing, "OK")
             Assert.Equal(ui.DataFile("run_.csv"), ui.Ctl("TextBoxData").Text)
             Assert.Equal("0", ui.Field("DataNo"))
-            ui.Click("OfflineToolStripMenuItem")
+            ui.Click("CloseDataFileToolStripMenuItem")
             Assert.Equal("", ui.Ctl("TextBoxData").Text)
         End Using
     End Sub

@@ -97,7 +97,7 @@ Public Class Ui
     Public Function DataFile(Name As String) As String
         DataFile = Path.Combine(Dir, Name)
         Answer("OK", "Open|" & DataFile)
-        Click("NormalToolStripMenuItem")
+        Click("OpenDataFileToolStripMenuItem")
     End Function
 
     ''' <summary>A private field of Form1.</summary>

@@ -145,7 +145,7 @@ Public Class UnitTests
 
             ' After Data File > Close a run saves nothing.
             Dim Saved = File.ReadAllText(F)
-            ui.Click("OfflineToolStripMenuItem")
+            ui.Click("CloseDataFileToolStripMenuItem")
             Start(ui, 0.3)
             ui.Click("ButtonStop")
             Assert.Equal(Saved, File.ReadAllText(F))
