@@ -1,6 +1,5 @@
 Imports System.IO
 Imports System.Text
-Imports System.Runtime.InteropServices
 
 Public Class Form1
 
@@ -40,8 +39,6 @@ Public Class Form1
     Dim Cpath As String
     Dim imgPath As String
     Dim SCimg As String
-    Private _shellExecute As Long
-    Private Property SW_SHOWNORMAL As Object
     Dim ADmodel As String = "d"
     Dim ADmodel_B As String = ""
     Dim TimeFIx As Integer
@@ -56,15 +53,6 @@ Public Class Form1
     Dim Ybase As Integer    'BaseLine position on draw scale
     Dim Mean As String
     Dim Mean_B As Integer
-
-    Private Property ShellExecute(hwnd As Integer, operation As String, strFilePath As String, vbNullString As String, directory As String, showCmd As Object) As Long
-        Get
-            Return _shellExecute
-        End Get
-        Set(value As Long)
-            _shellExecute = value
-        End Set
-    End Property
 
     ''' <summary>
     ''' Returns "Error" if any numeric box fails to convert. Base line and auto stop may be left
