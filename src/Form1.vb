@@ -131,7 +131,6 @@ Public Class Form1
 
         Else
             ScaleSet()
-            Dim kkey = "C"
             MsgBox("最初にSetメニューの中の calibration （Zero と 1.85V veference）の設定を行ってください。")
         End If
 
@@ -339,12 +338,9 @@ Public Class Form1
     ''' accepted, so the result is 0..255, and 256 means an unreadable byte.
     ''' </summary>
     Private Function RecNum() As Integer
-        Dim b, c As String
         If ((RdChr(0) > "/" And RdChr(0) < ":") Or (RdChr(0) > "@" And RdChr(0) < "G")) And _
             ((RdChr(1) > "/" And RdChr(1) < ":") Or (RdChr(1) > "@" And RdChr(1) < "G")) Then
-            b = RdChr(0) & RdChr(1)
-            c = "&H" & Mid(b, 1, 2)
-            Return CInt(c)
+            Return CInt("&H" & RdChr(0) & RdChr(1))
 
         Else
             Return 256  '1Byte READ ERROR
@@ -487,8 +483,6 @@ Public Class Form1
     ''' </summary>
     Private Sub Timer1_Tick(sender As System.Object, e As System.EventArgs) Handles Timer1.Tick
         Dim oxs As String
-        Dim g As System.Drawing.Graphics
-        g = System.Drawing.Graphics.FromImage(PictureBoxD.Image)
         Dim Adflg As String
 
         Timer1.Enabled = False
@@ -583,7 +577,6 @@ Public Class Form1
             Timer1.Enabled = Me.Enabled
 
         End If
-        g.Dispose()
 
     End Sub
 
@@ -744,20 +737,12 @@ ExitEND:
     End Sub
 
     Sub SaveData_main(fname As String, sample As Single, ai As Integer)
-        Dim ss As String
-        Dim ns As String
-        Dim ds As String = Date.Now.ToString("g")
-
-
-        ss = Single.Parse(sample)
-        ns = CStr(ai)
-
         Try
             Dim sw As New System.IO.StreamWriter(fname, False, System.Text.Encoding.Default)
             sw.WriteLine("Data with welraRio")
-            sw.WriteLine("Date," & ds)
-            sw.WriteLine("Sampling Time(Sec)," & ss)
-            sw.WriteLine("Number of Data," & ns)
+            sw.WriteLine("Date," & Date.Now.ToString("g"))
+            sw.WriteLine("Sampling Time(Sec)," & sample)
+            sw.WriteLine("Number of Data," & ai)
             sw.WriteLine("Curve fit,," & TextBoxCurve.Text)
 
             sw.WriteLine("Input(Volt),Mark,Result")
@@ -1403,7 +1388,6 @@ ErrorExit:
     Private Sub OpenDataFile_Click(sender As System.Object, e As System.EventArgs) Handles OpenDataFileToolStripMenuItem.Click
         Dim ofdSampleDialog As OpenFileDialog
         Dim st2 As String
-        Dim sp As Integer
 
 
         Dim chk As Integer
@@ -1427,7 +1411,6 @@ ErrorExit:
             If ofdSampleDialog.ShowDialog() = DialogResult.OK Then
                 DataFile = ofdSampleDialog.FileName
                 TextBoxData.Text = DataFile
-                sp = DataFile.IndexOf(".")
                 DataDir = DataFile
             Else
                 'If 「キャンセル」ボタンがクリックされれば、処理を中止
