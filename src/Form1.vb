@@ -194,8 +194,8 @@ Public Class Form1
         Command("MM")
         ' The first character of the model line decides how Timer1_Tick reads data: "d" means hex
         ' lines with a range flag.
-        Dim ModeName As String = SerialPort.ReadLine
-        ADmodel = Mid(ModeName, 1, 1)
+        Dim ModelName As String = SerialPort.ReadLine
+        ADmodel = Mid(ModelName, 1, 1)
 
         ' The warning is shown once for each model seen, not on every start.
         If ADmodel <> "d" And ADmodel_B <> ADmodel Then
@@ -1282,11 +1282,10 @@ ErrorExit:
                 SerialPort.RtsEnable = True
                 SerialPort.Open()
                 Command("KT")
-                ' This local Tscale holds the unit's sampling interval in 10 ms ticks, not the
-                ' field.
-                Dim Tscale As Integer = Convert.ToInt32(SerialPort.ReadLine, 16)
+                ' The unit's sampling interval in 10 ms ticks.
+                Dim Ticks As Integer = Convert.ToInt32(SerialPort.ReadLine, 16)
                 Dim tp As String
-                TextBoxMean.Text = CStr(Tscale)
+                TextBoxMean.Text = CStr(Ticks)
                 ' Each branch sets TextTime to 20 samples per division, so 5 pixels per sample and
                 ' 100 samples per page. Example: 2 s sampling gives 40 Sec/div.
                 Dim Nt As Decimal = Decimal.Divide(Decimal.Parse(TextBoxMean.Text), 100)
